@@ -15,6 +15,11 @@ namespace ScrRecXLib
     [ComImport, Guid("79E2D3F4-BB89-4240-8A6E-E412C119D9F9")]
     public class FMScrRecClass : IFMScrRec, FMScrRec, _IFMScrRecEvents_Event
     {
+        [DispId(1)]
+        public extern virtual string VersionString
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] get;
+        }
         [DispId(2)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void SetTraceLevel(int level);
@@ -27,6 +32,16 @@ namespace ScrRecXLib
         [DispId(5)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void FreeCodecs();
+        [DispId(6)]
+        public extern virtual uint VideoCodecCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(6)] get;
+        }
+        [DispId(7)]
+        public extern virtual uint AudioCodecCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(7)] get;
+        }
         [DispId(8)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [return: MarshalAs(UnmanagedType.BStr)]
@@ -41,12 +56,156 @@ namespace ScrRecXLib
         [DispId(11)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual int GetAudioCodecIndexByName([In, MarshalAs(UnmanagedType.BStr)] string name);
+        [DispId(12)]
+        public extern virtual string VideoCodecName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(12)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(12)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(13)]
+        public extern virtual string AudioCodecName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(13)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(13)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(14)]
+        public extern virtual string VideoCodecData
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(14)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(14)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(15)]
+        public extern virtual string AudioCodecData
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
         [DispId(0x10)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void ConfigureVideoCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
         [DispId(0x11)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void ConfigureAudioCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
+        [DispId(18)]
+        public extern virtual string VideoFile
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(18)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(18)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(19)]
+        public extern virtual uint VideoFormat
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(19)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(19)] [param: In] set;
+        }
+        [DispId(20)]
+        public extern virtual int Left
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(20)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(20)] [param: In] set;
+        }
+        [DispId(21)]
+        public extern virtual int Top
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(21)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(21)] [param: In] set;
+        }
+        [DispId(22)]
+        public extern virtual int Right
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(22)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(22)] [param: In] set;
+        }
+        [DispId(23)]
+        public extern virtual int Bottom
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(23)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(23)] [param: In] set;
+        }
+        [DispId(24)]
+        public extern virtual uint Alignment
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(24)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(24)] [param: In] set;
+        }
+        [DispId(25)]
+        public extern virtual double FramesPerSecond
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(25)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(25)] [param: In] set;
+        }
+        [DispId(26)]
+        public extern virtual uint KeyFrameInterval
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(26)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(26)] [param: In] set;
+        }
+        [DispId(27)]
+        public extern virtual int RecordCursor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(27)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(27)] [param: In] set;
+        }
+        [DispId(28)]
+        public extern virtual int HighlightCursor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(28)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(28)] [param: In] set;
+        }
+        [DispId(29)]
+        public extern virtual uint HighlightColor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(29)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(29)] [param: In] set;
+        }
+        [DispId(30)]
+        public extern virtual int FlashingBorder
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(30)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(30)] [param: In] set;
+        }
+        [DispId(31)]
+        public extern virtual int CaptureLayeredWindows
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(31)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(31)] [param: In] set;
+        }
+        [DispId(32)]
+        public extern virtual int FollowMouse
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(32)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(32)] [param: In] set;
+        }
+        [DispId(33)]
+        public extern virtual int RecordAudio
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(33)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(33)] [param: In] set;
+        }
+        [DispId(34)]
+        public extern virtual uint WMQuality
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(34)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(34)] [param: In] set;
+        }
+        [DispId(35)]
+        public extern virtual string WMCustomProfile
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(35)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(35)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(36)]
+        public extern virtual string AudioDeviceName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(36)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(36)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(37)]
+        public extern virtual string AudioInputName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
         /// <summary>
         /// EnumAudioDevices fills the device list that the device and input lookups read.
         /// FreeAudioDevices releases it.
@@ -57,6 +216,11 @@ namespace ScrRecXLib
         [DispId(0x2f)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void FreeAudioDevices();
+        [DispId(48)]
+        public extern virtual uint AudioDeviceCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(48)] get;
+        }
         [DispId(0x31)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual int GetAudioInputCount([In] int iDevice);
@@ -103,6 +267,11 @@ namespace ScrRecXLib
         [DispId(0x3f)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void Dummy();
+        public extern virtual event _IFMScrRecEvents_RecordingErrorEventHandler RecordingError;
+        public extern virtual event _IFMScrRecEvents_RecordingCompleteEventHandler RecordingComplete;
+        public extern virtual event _IFMScrRecEvents_EncodingErrorEventHandler EncodingError;
+        public extern virtual event _IFMScrRecEvents_EncodingCompleteEventHandler EncodingComplete;
+        public extern virtual event _IFMScrRecEvents_EncodingProgressEventHandler EncodingProgress;
     }
 
     /// <summary>
@@ -112,6 +281,11 @@ namespace ScrRecXLib
     [TypeLibType(0x10c0), ComImport, Guid("DDA5FD70-9416-40A9-8DAC-94F778ADCF62")]
     public interface IFMScrRec
     {
+        [DispId(1)]
+        string VersionString
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] get;
+        }
         [DispId(2)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void SetTraceLevel(int level);
@@ -123,6 +297,16 @@ namespace ScrRecXLib
         void LoadCodecs();
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(5)]
         void FreeCodecs();
+        [DispId(6)]
+        uint VideoCodecCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(6)] get;
+        }
+        [DispId(7)]
+        uint AudioCodecCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(7)] get;
+        }
         [DispId(8)]
         [return: MarshalAs(UnmanagedType.BStr)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -136,18 +320,167 @@ namespace ScrRecXLib
         [DispId(11)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         int GetAudioCodecIndexByName([In, MarshalAs(UnmanagedType.BStr)] string name);
+        [DispId(12)]
+        string VideoCodecName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(12)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(12)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(13)]
+        string AudioCodecName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(13)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(13)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(14)]
+        string VideoCodecData
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(14)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(14)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(15)]
+        string AudioCodecData
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
         [DispId(0x10)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void ConfigureVideoCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
         [DispId(0x11)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void ConfigureAudioCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
+        [DispId(18)]
+        string VideoFile
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(18)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(18)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(19)]
+        uint VideoFormat
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(19)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(19)] [param: In] set;
+        }
+        [DispId(20)]
+        int Left
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(20)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(20)] [param: In] set;
+        }
+        [DispId(21)]
+        int Top
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(21)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(21)] [param: In] set;
+        }
+        [DispId(22)]
+        int Right
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(22)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(22)] [param: In] set;
+        }
+        [DispId(23)]
+        int Bottom
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(23)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(23)] [param: In] set;
+        }
+        [DispId(24)]
+        uint Alignment
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(24)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(24)] [param: In] set;
+        }
+        [DispId(25)]
+        double FramesPerSecond
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(25)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(25)] [param: In] set;
+        }
+        [DispId(26)]
+        uint KeyFrameInterval
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(26)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(26)] [param: In] set;
+        }
+        [DispId(27)]
+        int RecordCursor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(27)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(27)] [param: In] set;
+        }
+        [DispId(28)]
+        int HighlightCursor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(28)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(28)] [param: In] set;
+        }
+        [DispId(29)]
+        uint HighlightColor
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(29)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(29)] [param: In] set;
+        }
+        [DispId(30)]
+        int FlashingBorder
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(30)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(30)] [param: In] set;
+        }
+        [DispId(31)]
+        int CaptureLayeredWindows
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(31)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(31)] [param: In] set;
+        }
+        [DispId(32)]
+        int FollowMouse
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(32)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(32)] [param: In] set;
+        }
+        [DispId(33)]
+        int RecordAudio
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(33)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(33)] [param: In] set;
+        }
+        [DispId(34)]
+        uint WMQuality
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(34)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(34)] [param: In] set;
+        }
+        [DispId(35)]
+        string WMCustomProfile
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(35)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(35)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(36)]
+        string AudioDeviceName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(36)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(36)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
+        [DispId(37)]
+        string AudioInputName
+        {
+            [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] get;
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
+        }
         [DispId(0x2e)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void EnumAudioDevices();
         [DispId(0x2f)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void FreeAudioDevices();
+        [DispId(48)]
+        uint AudioDeviceCount
+        {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(48)] get;
+        }
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x31)]
         int GetAudioInputCount([In] int iDevice);
         [return: MarshalAs(UnmanagedType.BStr)]
@@ -178,6 +511,22 @@ namespace ScrRecXLib
         [DispId(0x3f)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void Dummy();
+    }
+
+    [ComImport, Guid("DDA5FD70-9416-40A9-8DAC-94F778ADCF62"), CoClass(typeof(FMScrRecClass))]
+    public interface FMScrRec : IFMScrRec, _IFMScrRecEvents_Event
+    {
+    }
+
+    [ComEventInterface(typeof(_IFMScrRecEvents), typeof(_IFMScrRecEvents_EventProvider))]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    public interface _IFMScrRecEvents_Event
+    {
+        event _IFMScrRecEvents_RecordingErrorEventHandler RecordingError;
+        event _IFMScrRecEvents_RecordingCompleteEventHandler RecordingComplete;
+        event _IFMScrRecEvents_EncodingErrorEventHandler EncodingError;
+        event _IFMScrRecEvents_EncodingCompleteEventHandler EncodingComplete;
+        event _IFMScrRecEvents_EncodingProgressEventHandler EncodingProgress;
     }
 
     [ComVisible(false)]
@@ -310,6 +659,11 @@ namespace ScrRecXLib
         private System.Runtime.InteropServices.ComTypes.IConnectionPointContainer m_ConnectionPointContainer;
         private System.Collections.ArrayList m_aEventSinkHelpers;
         private System.Runtime.InteropServices.ComTypes.IConnectionPoint m_ConnectionPoint;
+        event _IFMScrRecEvents_RecordingErrorEventHandler _IFMScrRecEvents_Event.RecordingError { add { add_RecordingError(value); } remove { remove_RecordingError(value); } }
+        event _IFMScrRecEvents_RecordingCompleteEventHandler _IFMScrRecEvents_Event.RecordingComplete { add { add_RecordingComplete(value); } remove { remove_RecordingComplete(value); } }
+        event _IFMScrRecEvents_EncodingErrorEventHandler _IFMScrRecEvents_Event.EncodingError { add { add_EncodingError(value); } remove { remove_EncodingError(value); } }
+        event _IFMScrRecEvents_EncodingCompleteEventHandler _IFMScrRecEvents_Event.EncodingComplete { add { add_EncodingComplete(value); } remove { remove_EncodingComplete(value); } }
+        event _IFMScrRecEvents_EncodingProgressEventHandler _IFMScrRecEvents_Event.EncodingProgress { add { add_EncodingProgress(value); } remove { remove_EncodingProgress(value); } }
 
         /// <summary>
         /// Looks up the connection point for the event interface in the container given to the
