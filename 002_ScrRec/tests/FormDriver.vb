@@ -1,0 +1,115 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives MainForm as a user does: in a working folder of its own, where data.txt is kept, on a
+''' thread with the Windows Forms synchronization context that Application.Run would install.
+''' </summary>
+Public Class FormDriver
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private ReadOnly m_strOldFolder As String = Directory.GetCurrentDirectory()
+    Public Form As MainForm
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        Directory.SetCurrentDirectory(Folder)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+    End Sub
+
+    Public Function Open() As MainForm
+        Form = New MainForm()
+        Form.Show()
+        Pump(300)
+        Return Form
+    End Function
+
+    Public Function Ctl(Of T As Control)(ByVal name As String) As T
+        Return CType(Form.Controls.Find(name, True)(0), T)
+    End Function
+
+    Public Sub Click(ByVal name As String)
+        Ctl(Of Button)(name).PerformClick()
+        Pump(50)
+    End Sub
+
+    Public Sub Pick(ByVal name As String, ByVal item As String)
+        Dim cb As ComboBox = Ctl(Of ComboBox)(name)
+        cb.SelectedIndex = cb.Items.IndexOf(item)
+    End Sub
+
+    Public Sub Close()
+        Form.Close()
+        Pump(100)
+    End Sub
+
+    Public Shared Sub Pump(ByVal ms As Integer)
+        Wait(Function() False, ms)
+    End Sub
+
+    ''' <summary>Pumps messages until the condition holds or the time is up.</summary>
+    Public Shared Function Wait(ByVal condition As Func(Of Boolean), ByVal ms As Integer) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        While sw.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            If condition() Then Return True
+            Thread.Sleep(10)
+        End While
+        Return condition()
+    End Function
+
+    ''' <summary>Runs the action and returns the text of the message box that it, or what it
+    ''' starts, shows within the time given; the box is closed.</summary>
+    Public Shared Function MessageOf(ByVal action As Action, Optional ByVal ms As Integer = 5000) As String
+        Dim text As String = Nothing
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If f.GetType().Name = "MessageBoxForm" Then
+                        text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                        f.Close()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        action()
+        Wait(Function() text IsNot Nothing, ms)
+        timer.Dispose()
+        Return text
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.SetCurrentDirectory(m_strOldFolder)
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+''' <summary>Keeps what is written to System.Diagnostics.Trace while it is listening.</summary>
+Public Class TraceLines
+    Inherits TraceListener
+    Implements IDisposable
+
+    Public ReadOnly Lines As New List(Of String)
+
+    Public Sub New()
+        Trace.Listeners.Add(Me)
+    End Sub
+
+    Public Overrides Sub Write(ByVal message As String)
+        Lines.Add(message)
+    End Sub
+
+    Public Overrides Sub WriteLine(ByVal message As String)
+        Lines.Add(message)
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Trace.Listeners.Remove(Me)
+        MyBase.Dispose(disposing)
+    End Sub
+End Class

@@ -1,0 +1,86 @@
+''' <summary>The jobs of MainForm, each run as a user runs it, with the recorder stand-in behind it.</summary>
+Public Class MainFormTests
+    Implements IDisposable
+
+    Private ReadOnly d As New FormDriver()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        d.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub StartShowsSavedSettingsVersionListsAndStoppedButtons()
+        File.WriteAllLines(Path.Combine(d.Folder, "data.txt"), {"10,20,320,240", "/tmp/x.avi", "Test Signal", "Sine 1000 Hz", "0,1,1,0", "", "", "25", "4,0", ""})
+        d.Open()
+        Assert.Equal("Screen Recorder", d.Form.Text)
+        Assert.Equal({"10", "20", "320", "240"}, {d.Ctl(Of TextBox)("edLeft").Text, d.Ctl(Of TextBox)("edTop").Text, d.Ctl(Of TextBox)("edWidth").Text, d.Ctl(Of TextBox)("edHeight").Text})
+        Assert.Equal("/tmp/x.avi", d.Ctl(Of TextBox)("edVideoFile").Text)
+        Assert.Contains("ffmpeg", d.Ctl(Of Label)("lblVersion").Text)
+        Assert.Equal({"Test Signal", "Silence"}, d.Ctl(Of ComboBox)("cbAudioDevices").Items.Cast(Of String)())
+        Assert.Equal("Sine 1000 Hz", d.Ctl(Of ComboBox)("cbAudioInputs").SelectedItem)
+        Assert.Equal("mpeg4", d.Ctl(Of ComboBox)("cbVideoCodecs").SelectedItem)
+        Assert.Equal("pcm_s16le", d.Ctl(Of ComboBox)("cbAudioCodecs").SelectedItem)
+        Assert.True(d.Ctl(Of CheckBox)("chkRecordSound").Checked)
+        Assert.Equal("25", d.Ctl(Of TextBox)("edFrameRate").Text)
+        Assert.Equal(4, d.Ctl(Of TrackBar)("tbQuality").Value)
+        Assert.Equal({True, False, False, True, True}, {"btnStart", "btnStop", "btnPause", "btnRect", "btnWindow"}.Select(Function(n) d.Ctl(Of Button)(n).Enabled))
+        d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AudioInputsFollowTheDeviceAndReachTheRecorder()
+        d.Open()
+        d.Pick("cbAudioDevices", "Silence")
+        Assert.Equal({"Silence"}, d.Ctl(Of ComboBox)("cbAudioInputs").Items.Cast(Of String)())
+        Assert.False(d.Ctl(Of ComboBox)("cbAudioInputs").Enabled)
+        d.Pick("cbAudioDevices", "Test Signal")
+        d.Pick("cbAudioInputs", "Sine 1000 Hz")
+        d.Close()
+        ' FormClosed reads device and input back from the recorder.
+        Dim lines As String() = File.ReadAllLines(Path.Combine(d.Folder, "data.txt"))
+        Assert.Equal({"Test Signal", "Sine 1000 Hz"}, {lines(2), lines(3)})
+    End Sub
+
+    <Fact>
+    Public Sub TestButtonCallsDummy()
+        d.Open()
+        Using t As New TraceLines()
+            d.Click("btnTest")
+            Assert.Contains(t.Lines, Function(l) l.Contains("Dummy"))
+        End Using
+        d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ClosingKeepsEverySettingForTheNextStart()
+        d.Open()
+        d.Ctl(Of TextBox)("edLeft").Text = "5"
+        d.Ctl(Of TextBox)("edTop").Text = "6"
+        d.Ctl(Of TextBox)("edWidth").Text = "64"
+        d.Ctl(Of TextBox)("edHeight").Text = "48"
+        d.Ctl(Of TextBox)("edVideoFile").Text = "/tmp/v.avi"
+        d.Pick("cbFormat", "WMV")
+        d.Ctl(Of CheckBox)("chkHighlightCursor").Checked = True
+        d.Ctl(Of CheckBox)("chkFollowMouse").Checked = True
+        d.Pick("cbVideoCodecs", "mjpeg")
+        d.Pick("cbAudioCodecs", "mp2")
+        d.Ctl(Of TextBox)("edFrameRate").Text = "30"
+        d.Ctl(Of TrackBar)("tbQuality").Value = 7
+        d.Ctl(Of CheckBox)("chkCustomProfile").Checked = True
+        d.Ctl(Of TextBox)("edProfile").Text = "/tmp/p.prx"
+        d.Close()
+
+        d.Open()
+        Assert.Equal({"5", "6", "64", "48"}, {d.Ctl(Of TextBox)("edLeft").Text, d.Ctl(Of TextBox)("edTop").Text, d.Ctl(Of TextBox)("edWidth").Text, d.Ctl(Of TextBox)("edHeight").Text})
+        Assert.Equal("/tmp/v.wmv", d.Ctl(Of TextBox)("edVideoFile").Text)
+        Assert.Equal("WMV", d.Ctl(Of ComboBox)("cbFormat").SelectedItem)
+        Assert.True(d.Ctl(Of CheckBox)("chkHighlightCursor").Checked And d.Ctl(Of CheckBox)("chkFollowMouse").Checked)
+        Assert.Equal("mjpeg", d.Ctl(Of ComboBox)("cbVideoCodecs").SelectedItem)
+        Assert.Equal("mp2", d.Ctl(Of ComboBox)("cbAudioCodecs").SelectedItem)
+        Assert.Equal("30", d.Ctl(Of TextBox)("edFrameRate").Text)
+        Assert.Equal(7, d.Ctl(Of TrackBar)("tbQuality").Value)
+        Assert.True(d.Ctl(Of CheckBox)("chkCustomProfile").Checked)
+        Assert.Equal("/tmp/p.prx", d.Ctl(Of TextBox)("edProfile").Text)
+        d.Close()
+    End Sub
+End Class
