@@ -41,6 +41,31 @@ Public Class FormDriver
         cb.SelectedIndex = cb.Items.IndexOf(item)
     End Sub
 
+    Public Sub SetText(ByVal name As String, ByVal text As String)
+        Ctl(Of TextBox)(name).Text = text
+    End Sub
+
+    ''' <summary>Types the area and the video file, in the working folder, to record into.</summary>
+    Public Function Prepare(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer, ByVal file As String) As String
+        SetText("edLeft", left.ToString())
+        SetText("edTop", top.ToString())
+        SetText("edWidth", width.ToString())
+        SetText("edHeight", height.ToString())
+        SetText("edVideoFile", Path.Combine(Folder, file))
+        Return Path.Combine(Folder, file)
+    End Function
+
+    ''' <summary>Start, ms milliseconds of recording, Stop.</summary>
+    Public Sub Record(ByVal ms As Integer)
+        Click("btnStart")
+        Pump(ms)
+        Click("btnStop")
+    End Sub
+
+    Public Function Enabled(ByVal ParamArray names As String()) As Boolean()
+        Return names.Select(Function(n) Ctl(Of Control)(n).Enabled).ToArray()
+    End Function
+
     Public Sub Close()
         Form.Close()
         Pump(100)
@@ -84,6 +109,12 @@ Public Class FormDriver
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The recorder's wrapper releases it through this thread's context: let that happen now,
+        ' while the context still runs, not when the test run unloads.
+        Form = Nothing
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Pump(50)
         Directory.SetCurrentDirectory(m_strOldFolder)
         Directory.Delete(Folder, True)
     End Sub
