@@ -643,6 +643,18 @@ Public Class MainForm
 
     End Sub
 
+    Private Sub btnSelectProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectProfile.Click
+        Dim dlg As OpenFileDialog = New OpenFileDialog
+
+        dlg.DefaultExt = "prx"
+        dlg.Filter = "Windows Media Profiles (*.prx)|*.prx"
+
+        If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            edProfile.Text = dlg.FileName
+        End If
+
+    End Sub
+
     Private Sub cbAudioDevices_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbAudioDevices.SelectedIndexChanged
         OnAudioDeviceChanged(True)
     End Sub

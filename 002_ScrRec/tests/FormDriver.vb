@@ -17,6 +17,8 @@ Public Class FormDriver
     Public Sub New()
         Directory.CreateDirectory(Folder)
         Directory.SetCurrentDirectory(Folder)
+        ' File dialogs open in the desktop folder, which must exist.
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Folder)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
     End Sub
 
@@ -62,6 +64,10 @@ Public Class FormDriver
         Click("btnStop")
     End Sub
 
+    Public Function Area() As String()
+        Return {"edLeft", "edTop", "edWidth", "edHeight"}.Select(Function(n) Ctl(Of TextBox)(n).Text).ToArray()
+    End Function
+
     Public Function Enabled(ByVal ParamArray names As String()) As Boolean()
         Return names.Select(Function(n) Ctl(Of Control)(n).Enabled).ToArray()
     End Function
@@ -89,24 +95,44 @@ Public Class FormDriver
     ''' <summary>Runs the action and returns the text of the message box that it, or what it
     ''' starts, shows within the time given; the box is closed.</summary>
     Public Shared Function MessageOf(ByVal action As Action, Optional ByVal ms As Integer = 5000) As String
-        Dim text As String = Nothing
+        Return Answer(action,
+            Function(f)
+                If f.GetType().Name <> "MessageBoxForm" Then Return Nothing
+                f.Close()
+                Return CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+            End Function, ms)
+    End Function
+
+    ''' <summary>Runs the action and answers the modal window that it opens: answerer is given each
+    ''' other open window and returns Nothing for a window that is not its own.</summary>
+    Public Shared Function Answer(ByVal action As Action, ByVal answerer As Func(Of Form, String), Optional ByVal ms As Integer = 5000) As String
+        Dim result As String = Nothing
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms
-                    If f.GetType().Name = "MessageBoxForm" Then
-                        text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
-                        f.Close()
-                        Exit For
-                    End If
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If result Is Nothing And Not TypeOf f Is MainForm Then result = answerer(f)
                 Next
             End Sub
         timer.Start()
         action()
-        Wait(Function() text IsNot Nothing, ms)
+        Wait(Function() result IsNot Nothing, ms)
         timer.Dispose()
-        Return text
+        Return result
     End Function
+
+    ''' <summary>Types the file name into a file dialog and presses its Open or Save.</summary>
+    Public Shared Function Choose(ByVal dialog As Form, ByVal file As String) As String
+        If dialog.GetType().Name <> "DialogForm" Then Return Nothing
+        dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = file
+        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" Or b.Text = "Save").PerformClick()
+        Return file
+    End Function
+
+    ''' <summary>Starts xdotool with the commands, to act while the form waits for the user.</summary>
+    Public Shared Sub Xdotool(ByVal commands As String)
+        Process.Start("xdotool", commands).Dispose()
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         ' The recorder's wrapper releases it through this thread's context: let that happen now,

@@ -113,17 +113,7 @@ namespace ScrRec
             {
                 StreamWriter f = new StreamWriter(strFile);
 
-                f.WriteLine(m_nLeft + "," + m_nTop + "," + m_nWidth + "," + m_nHeight);
-                f.WriteLine(m_strVideoFile);
-                f.WriteLine(m_strAudioDevice);
-                f.WriteLine(m_strAudioInput);
-                // Flags are written as 0 or 1, and loading treats any nonzero value as true.
-                f.WriteLine(m_nFormat + "," + Convert.ToInt32(m_bRecordSound) + "," + Convert.ToInt32(m_bHighlightCursor) + "," + Convert.ToInt32(m_bFollowMouse));
-                f.WriteLine(m_strVideoCodecData);
-                f.WriteLine(m_strAudioCodecData);
-                f.WriteLine(m_nFrameRate);
-                f.WriteLine(m_nWmvQuality + "," + Convert.ToInt32(m_bCustomProfile));
-                f.WriteLine(m_strProfile);
+                WriteTo(f);
                 f.Close();
             }
             catch (IOException)
@@ -133,8 +123,29 @@ namespace ScrRec
             return true;
         }
 
+        private void WriteTo(TextWriter f)
+        {
+            f.WriteLine(m_nLeft + "," + m_nTop + "," + m_nWidth + "," + m_nHeight);
+            f.WriteLine(m_strVideoFile);
+            f.WriteLine(m_strAudioDevice);
+            f.WriteLine(m_strAudioInput);
+            // Flags are written as 0 or 1, and loading treats any nonzero value as true.
+            f.WriteLine(m_nFormat + "," + Convert.ToInt32(m_bRecordSound) + "," + Convert.ToInt32(m_bHighlightCursor) + "," + Convert.ToInt32(m_bFollowMouse));
+            f.WriteLine(m_strVideoCodecData);
+            f.WriteLine(m_strAudioCodecData);
+            f.WriteLine(m_nFrameRate);
+            f.WriteLine(m_nWmvQuality + "," + Convert.ToInt32(m_bCustomProfile));
+            f.WriteLine(m_strProfile);
+        }
+
+        /// <summary>
+        /// Writes the settings to System.Diagnostics.Trace as SaveToFile writes them to the file.
+        /// </summary>
         public void Trace()
         {
+            StringWriter w = new StringWriter();
+            WriteTo(w);
+            System.Diagnostics.Trace.Write(w.ToString());
         }
     }
 }
