@@ -227,11 +227,12 @@ Public Class MainForm
         Try
             ' State and buttons change before Stop is called, so a later call, such as the one
             ' from RecordingError, returns at the check above. If Stop throws, the state still
-            ' stays Stopped.
+            ' stays Stopped, and its message is shown.
             m_State = RecorderState.rsStopped
             UpdateState()
             m_Rec.Stop()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Return False
         End Try
         Return True
@@ -487,6 +488,7 @@ Public Class MainForm
             cbAudioDevices.Enabled = False
             cbAudioInputs.Enabled = False
             chkRecordSound.Checked = False
+            m_RecOpt.m_bRecordSound = False
         End If
 
         ' Video
@@ -530,6 +532,9 @@ Public Class MainForm
     ''' </summary>
     Private Sub MainForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         'clean up
+        ' Without the connection point Init failed before it filled the boxes, so there is nothing
+        ' to release or save.
+        If m_icp Is Nothing Then Return
         m_icp.Unadvise(m_nCookie)
 
         'save setttings
@@ -550,9 +555,8 @@ Public Class MainForm
         m_RecOpt.m_strVideoCodecData = m_Rec.VideoCodecData
         m_RecOpt.m_strAudioCodecData = m_Rec.AudioCodecData
 
-        ' Only whole, non-negative numbers convert here, although PrepareVideoRecorder accepts
-        ' fractions.
-        m_RecOpt.m_nFrameRate = Convert.ToUInt32(edFrameRate.Text)
+        ' A fraction, which PrepareVideoRecorder accepts, is saved rounded to a whole number.
+        m_RecOpt.m_nFrameRate = Convert.ToUInt32(Convert.ToDouble(edFrameRate.Text))
         m_RecOpt.m_nWmvQuality = Convert.ToUInt32(tbQuality.Value)
         m_RecOpt.m_bCustomProfile = chkCustomProfile.Checked
         m_RecOpt.m_strProfile = edProfile.Text

@@ -64,7 +64,7 @@ Public Class MainFormTests
         d.Ctl(Of CheckBox)("chkFollowMouse").Checked = True
         d.Pick("cbVideoCodecs", "mjpeg")
         d.Pick("cbAudioCodecs", "mp2")
-        d.Ctl(Of TextBox)("edFrameRate").Text = "30"
+        d.Ctl(Of TextBox)("edFrameRate").Text = "29.6"
         d.Ctl(Of TrackBar)("tbQuality").Value = 7
         d.Ctl(Of CheckBox)("chkCustomProfile").Checked = True
         d.Ctl(Of TextBox)("edProfile").Text = "/tmp/p.prx"
@@ -82,6 +82,22 @@ Public Class MainFormTests
         Assert.True(d.Ctl(Of CheckBox)("chkCustomProfile").Checked)
         Assert.Equal("/tmp/p.prx", d.Ctl(Of TextBox)("edProfile").Text)
         d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartThatCannotCreateTheRecorderSaysSoClosesAndKeepsTheSettings()
+        Dim data As String = Path.Combine(d.Folder, "data.txt")
+        File.WriteAllLines(data, {"10,20,320,240", "/tmp/x.avi", "Silence", "Silence", "0,0,0,0", "", "", "25", "4,0", ""})
+        ' The recorder cannot be created without ffmpeg.
+        Dim searchPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", d.Folder)
+        Try
+            Assert.NotNull(FormDriver.MessageOf(Sub() d.Open()))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", searchPath)
+        End Try
+        Assert.True(d.Form.IsDisposed)
+        Assert.Equal("10,20,320,240", File.ReadAllLines(data)(0))
     End Sub
 
     <Fact>
