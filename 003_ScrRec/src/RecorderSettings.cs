@@ -56,9 +56,10 @@ namespace ScrRec
             }
 
             char[] cDelimiter = { ',' };
+            StreamReader f = null;
             try
             {
-                StreamReader f = new StreamReader(strFile);
+                f = new StreamReader(strFile);
 
                 string str = f.ReadLine().Trim();
                 // Empty entries are dropped, so "1,,2,3" gives only three items and every later
@@ -98,11 +99,19 @@ namespace ScrRec
 
                 f.Close();
             }
-            catch (IOException)
+            catch (Exception)
             {
-                // Fields read before the error keep their new values, so the object may hold a mix
-                // of loaded and earlier settings.
+                // A short file or a value that is not a number fails here too. Fields read before
+                // the error keep their new values, so the object may hold a mix of loaded and
+                // earlier settings.
                 return false;
+            }
+            finally
+            {
+                if (f != null)
+                {
+                    f.Close();
+                }
             }
             return true;
         }
@@ -111,10 +120,11 @@ namespace ScrRec
         {
             try
             {
-                StreamWriter f = new StreamWriter(strFile);
-
-                WriteTo(f);
-                f.Close();
+                using (StreamWriter f = new StreamWriter(strFile))
+                {
+                    WriteTo(f);
+                    f.Close();
+                }
             }
             catch (IOException)
             {

@@ -72,8 +72,10 @@ namespace ScrRec.Tests
             Assert.True(r.m_bHighlightCursor);
             Assert.Equal(uint.MaxValue, r.m_nFrameRate);
 
-            // A line that is not a number throws past the IOException handler.
-            Assert.Throws<FormatException>(() => new RecorderSettings().LoadFromFile(File("b.txt", "x,1,2,3")));
+            // A value that is not a number, a line with too few values and a short file fail the load.
+            Assert.False(new RecorderSettings().LoadFromFile(File("b.txt", "x,1,2,3")));
+            Assert.False(new RecorderSettings().LoadFromFile(File("c.txt", "1,2,3")));
+            Assert.False(new RecorderSettings().LoadFromFile(File("d.txt", "1,2,3,4", "v.avi")));
         }
     }
 }
