@@ -983,11 +983,24 @@ namespace ScrRecXLib
         #region IDisposable Members
 
         /// <summary>
-        /// This only suppresses finalization. It does not Unadvise the helpers or release the
-        /// connection point. Those are released only when the last handler is removed.
+        /// Unadvises the helpers that are still subscribed and releases the connection point, as
+        /// removing the last handler does.
         /// </summary>
         public void Dispose()
         {
+            lock (this)
+            {
+                if (this.m_ConnectionPoint != null)
+                {
+                    foreach (_IFMScrRecEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                    {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
             System.GC.SuppressFinalize(this);
         }
 
