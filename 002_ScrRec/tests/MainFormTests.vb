@@ -77,6 +77,7 @@ Public Class MainFormTests
         Assert.True(d.Ctl(Of CheckBox)("chkHighlightCursor").Checked And d.Ctl(Of CheckBox)("chkFollowMouse").Checked)
         Assert.Equal("mjpeg", d.Ctl(Of ComboBox)("cbVideoCodecs").SelectedItem)
         Assert.Equal("mp2", d.Ctl(Of ComboBox)("cbAudioCodecs").SelectedItem)
+        ' The fractional frame rate comes back rounded.
         Assert.Equal("30", d.Ctl(Of TextBox)("edFrameRate").Text)
         Assert.Equal(7, d.Ctl(Of TrackBar)("tbQuality").Value)
         Assert.True(d.Ctl(Of CheckBox)("chkCustomProfile").Checked)
