@@ -10,7 +10,7 @@ namespace ScrRecXLib
     /// The source interface name is given as a double-null-terminated list. That is the format
     /// ComSourceInterfaces expects for one or more event interfaces.
     /// </summary>
-    [TypeLibType(2), ComSourceInterfaces("ScrRecXLib._IFMScrRecEvents\0\0")]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("ScrRecXLib._IFMScrRecEvents\0\0")]
     [ClassInterface(ClassInterfaceType.None)]
     [ComImport, Guid("79E2D3F4-BB89-4240-8A6E-E412C119D9F9")]
     public class FMScrRecClass : IFMScrRec, FMScrRec, _IFMScrRecEvents_Event
@@ -80,10 +80,10 @@ namespace ScrRecXLib
             [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] get;
             [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
         }
-        [DispId(0x10)]
+        [DispId(16)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void ConfigureVideoCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
-        [DispId(0x11)]
+        [DispId(17)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void ConfigureAudioCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
         [DispId(18)]
@@ -210,10 +210,10 @@ namespace ScrRecXLib
         /// EnumAudioDevices fills the device list that the device and input lookups read.
         /// FreeAudioDevices releases it.
         /// </summary>
-        [DispId(0x2e)]
+        [DispId(46)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void EnumAudioDevices();
-        [DispId(0x2f)]
+        [DispId(47)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void FreeAudioDevices();
         [DispId(48)]
@@ -221,21 +221,21 @@ namespace ScrRecXLib
         {
             [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(48)] get;
         }
-        [DispId(0x31)]
+        [DispId(49)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual int GetAudioInputCount([In] int iDevice);
         [DispId(50)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public extern virtual string GetAudioDeviceNameByIndex([In] int iDevice);
-        [DispId(0x33)]
+        [DispId(51)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual int GetAudioDeviceIndexByName([In, MarshalAs(UnmanagedType.BStr)] string name);
         /// <summary>
         /// iInput indexes within device iDevice. GetAudioInputCount gives the count for that
         /// device.
         /// </summary>
-        [DispId(0x34)]
+        [DispId(52)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public extern virtual string GetAudioInputNameByIndex([In] int iDevice, [In] int iInput);
@@ -243,28 +243,28 @@ namespace ScrRecXLib
         /// delay is passed straight to the native recorder. Its unit and any range limit are set
         /// there.
         /// </summary>
-        [DispId(0x35)]
+        [DispId(53)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void Start([In] int delay);
-        [DispId(0x36)]
+        [DispId(54)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void Stop();
-        [DispId(0x37)]
+        [DispId(55)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void Pause();
-        [DispId(0x38)]
+        [DispId(56)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual double GetRealFPS();
-        [DispId(0x39)]
+        [DispId(57)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void SelectRectangle(out int pLeft, out int pTop, out int pRight, out int pBottom);
-        [DispId(0x3a)]
+        [DispId(58)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void SelectWindow(out int pLeft, out int pTop, out int pRight, out int pBottom);
-        [DispId(0x3b)]
+        [DispId(59)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual int GetElapsedTime();
-        [DispId(0x3f)]
+        [DispId(63)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         public extern virtual void Dummy();
         public extern virtual event _IFMScrRecEvents_RecordingErrorEventHandler RecordingError;
@@ -278,7 +278,7 @@ namespace ScrRecXLib
     /// Dual interface. Member order and DispIds must match the native vtable and the IDispatch ids.
     /// Reordering members breaks calls at run time.
     /// </summary>
-    [TypeLibType(0x10c0), ComImport, Guid("DDA5FD70-9416-40A9-8DAC-94F778ADCF62")]
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable), ComImport, Guid("DDA5FD70-9416-40A9-8DAC-94F778ADCF62")]
     public interface IFMScrRec
     {
         [DispId(1)]
@@ -344,10 +344,10 @@ namespace ScrRecXLib
             [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] get;
             [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(15)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
         }
-        [DispId(0x10)]
+        [DispId(16)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void ConfigureVideoCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
-        [DispId(0x11)]
+        [DispId(17)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void ConfigureAudioCodec([In] int index, [ComAliasName("stdole.OLE_HANDLE")] int hWnd);
         [DispId(18)]
@@ -470,10 +470,10 @@ namespace ScrRecXLib
             [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] get;
             [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(37)] [param: In, MarshalAs(UnmanagedType.BStr)] set;
         }
-        [DispId(0x2e)]
+        [DispId(46)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void EnumAudioDevices();
-        [DispId(0x2f)]
+        [DispId(47)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void FreeAudioDevices();
         [DispId(48)]
@@ -481,34 +481,34 @@ namespace ScrRecXLib
         {
             [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(48)] get;
         }
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x31)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(49)]
         int GetAudioInputCount([In] int iDevice);
         [return: MarshalAs(UnmanagedType.BStr)]
         [DispId(50)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         string GetAudioDeviceNameByIndex([In] int iDevice);
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x33)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(51)]
         int GetAudioDeviceIndexByName([In, MarshalAs(UnmanagedType.BStr)] string name);
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x34)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(52)]
         [return: MarshalAs(UnmanagedType.BStr)]
         string GetAudioInputNameByIndex([In] int iDevice, [In] int iInput);
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x35)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(53)]
         void Start([In] int delay);
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x36)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(54)]
         void Stop();
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x37)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(55)]
         void Pause();
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x38)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(56)]
         double GetRealFPS();
-        [DispId(0x39)]
+        [DispId(57)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void SelectRectangle(out int pLeft, out int pTop, out int pRight, out int pBottom);
-        [DispId(0x3a)]
+        [DispId(58)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void SelectWindow(out int pLeft, out int pTop, out int pRight, out int pBottom);
-        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x3b)]
+        [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(59)]
         int GetElapsedTime();
-        [DispId(0x3f)]
+        [DispId(63)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void Dummy();
     }
@@ -552,7 +552,7 @@ namespace ScrRecXLib
     /// The dispatch-only event interface. DispIds 1 to 5 are the ids the native side raises, and
     /// they must match for the sink methods to be reached.
     /// </summary>
-    [ComImport, Guid("9FB2C255-6E4B-4FC6-AB04-E69146D6E307"), TypeLibType(0x1040)]
+    [ComImport, Guid("9FB2C255-6E4B-4FC6-AB04-E69146D6E307"), TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
     public interface _IFMScrRecEvents
     {
         [DispId(1)]
