@@ -590,48 +590,48 @@ namespace ScrRecXLib
         /// Raised by the native side with an event code and an error code. They are passed through
         /// unchanged.
         /// </summary>
-        public void RecordingError(int a, int b)
+        public void RecordingError(int lEventCode, int lErrorCode)
         {
             // The delegate is copied into no local. A handler removed on another thread between
             // this check and the call could leave a null field here.
             if (this.m_RecordingErrorDelegate != null)
             {
-                this.m_RecordingErrorDelegate(a, b);
+                this.m_RecordingErrorDelegate(lEventCode, lErrorCode);
             }
         }
 
-        public void RecordingComplete(int a)
+        public void RecordingComplete(int duration)
         {
             if (this.m_RecordingCompleteDelegate != null)
             {
-                this.m_RecordingCompleteDelegate(a);
+                this.m_RecordingCompleteDelegate(duration);
             }
         }
 
-        public void EncodingError(int a, int b)
+        public void EncodingError(int lEventCode, int lErrorCode)
         {
             if (this.m_EncodingErrorDelegate != null)
             {
-                this.m_EncodingErrorDelegate(a, b);
+                this.m_EncodingErrorDelegate(lEventCode, lErrorCode);
             }
         }
 
-        public void EncodingComplete(int a)
+        public void EncodingComplete(int duration)
         {
             if (this.m_EncodingCompleteDelegate != null)
             {
-                this.m_EncodingCompleteDelegate(a);
+                this.m_EncodingCompleteDelegate(duration);
             }
         }
 
         /// <summary>
         /// Percent is passed through as received. Nothing here limits it to 0..100.
         /// </summary>
-        public void EncodingProgress(int a)
+        public void EncodingProgress(int percent)
         {
             if (this.m_EncodingProgressDelegate != null)
             {
-                this.m_EncodingProgressDelegate(a);
+                this.m_EncodingProgressDelegate(percent);
             }
         }
 
@@ -667,17 +667,16 @@ namespace ScrRecXLib
 
         /// <summary>
         /// Looks up the connection point for the event interface in the container given to the
-        /// constructor, then starts an empty list of sink helpers. The byte array is read as a Guid
-        /// in its little-endian field layout.
+        /// constructor, then starts an empty list of sink helpers.
         /// </summary>
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
-            Guid g = new Guid(new byte[] { 0x55, 0xc2, 0xb2, 0x9f, 0x4b, 0x6e, 0xc6, 0x4f, 0xab, 0x04, 0xe6, 0x91, 0x46, 0xd6, 0xe3, 7 });
+            Guid g = typeof(_IFMScrRecEvents).GUID;
             // FindConnectionPoint throws if the object does not support that interface as an event
             // source. In that case m_ConnectionPoint stays null and the list is not created.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out pCP);
-            this.m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint) pCP;
+            this.m_ConnectionPoint = pCP;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 
