@@ -50,7 +50,7 @@ Public Class MainForm
     End Enum
 
 
-    Private DATAFILE As [String] = "data.txt"
+    Private DATAFILE As String = "data.txt"
     Private DEFAULT_ALIGNMENT As Integer = 8
     Private DEFAULT_KEYFRAME_INTERVAL As Integer = 100
     Private m_Rec As FMScrRec
@@ -294,10 +294,10 @@ Public Class MainForm
             Dim i As Integer
             For i = 0 To DeviceNumber - 1
                 s = m_Rec.GetAudioDeviceNameByIndex(i)
-                cb.Items.Add(CType(s, Object))
+                cb.Items.Add(s)
 
                 If s.Equals(m_RecOpt.m_strAudioDevice) Then
-                    'found Previous Input
+                    'found Previous Device
                     bFound = True
                     ' Setting SelectedIndex raises SelectedIndexChanged even inside BeginUpdate,
                     ' so the recorder already gets the device and its inputs from here. If the
@@ -327,7 +327,7 @@ Public Class MainForm
         Dim curDevice As Integer = cbAudioDevices.SelectedIndex
         Dim bFound As Boolean = False
 
-        InputsNumber = CType(m_Rec.GetAudioInputCount(curDevice), Integer)
+        InputsNumber = m_Rec.GetAudioInputCount(curDevice)
         cb.Items.Clear()
         cb.BeginUpdate()
 
@@ -336,7 +336,7 @@ Public Class MainForm
             Dim i As Integer
             For i = 0 To InputsNumber - 1
                 s = m_Rec.GetAudioInputNameByIndex(curDevice, i)
-                cb.Items.Add(CType(s, Object))
+                cb.Items.Add(s)
 
                 ' The saved input is restored only when bSetAudioInput is True.
                 If bSetAudioInput And s.Equals(m_RecOpt.m_strAudioInput) Then
@@ -393,10 +393,10 @@ Public Class MainForm
             Dim i As Integer
             For i = 0 To codecsNumber - 1
                 s = m_Rec.GetVideoCodecNameByIndex(i)
-                cb.Items.Add(CType(s, Object))
+                cb.Items.Add(s)
 
                 If s.Equals(curCodecName) Then
-                    'found Previous Input
+                    'found Current Codec
                     bFound = True
                     cb.SelectedIndex = i
                 End If
@@ -438,10 +438,10 @@ Public Class MainForm
             Dim i As Integer
             For i = 0 To audioCodecsNumber - 1
                 s = m_Rec.GetAudioCodecNameByIndex(i)
-                cb.Items.Add(CType(s, Object))
+                cb.Items.Add(s)
 
                 If s.Equals(curCodecName) Then
-                    'found Previous Input
+                    'found Current Codec
                     bFound = True
                     cb.SelectedIndex = i
                 End If
@@ -462,7 +462,7 @@ Public Class MainForm
         m_RecOpt.Trace()
 
         m_Rec = New FMScrRec
-        m_Rec.SetTraceLevel(CType(9, UInteger))
+        m_Rec.SetTraceLevel(9)
         m_Sink = New RecorderSink(Me)
         ' Subscribes RecorderSink to the recorder's events. m_nCookie is the key that FormClosed
         ' passes to Unadvise.
@@ -537,7 +537,7 @@ Public Class MainForm
         If m_icp Is Nothing Then Return
         m_icp.Unadvise(m_nCookie)
 
-        'save setttings
+        'save settings
         m_RecOpt.m_nLeft = Convert.ToInt32(edLeft.Text)
         m_RecOpt.m_nTop = Convert.ToInt32(edTop.Text)
         m_RecOpt.m_nWidth = Convert.ToInt32(edWidth.Text)
