@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using System.Windows.Forms;
 
 namespace ScrRec
 {
@@ -38,7 +37,7 @@ namespace ScrRec
             m_strAudioDevice = "";
             m_strAudioInput = "";
             m_nFormat = 0; //Avi
-            m_bRecordSound = m_bHighlightCursor = m_bHighlightCursor = false;
+            m_bRecordSound = m_bHighlightCursor = m_bFollowMouse = false;
             m_strVideoCodecData = "";
             m_strAudioCodecData = "";
             m_nFrameRate = 15;
@@ -96,8 +95,6 @@ namespace ScrRec
                 // The profile line is read as written, without trimming, so its surrounding spaces
                 // are kept.
                 m_strProfile = f.ReadLine();
-
-                f.Close();
             }
             catch (Exception)
             {
@@ -123,7 +120,6 @@ namespace ScrRec
                 using (StreamWriter f = new StreamWriter(strFile))
                 {
                     WriteTo(f);
-                    f.Close();
                 }
             }
             catch (IOException)
