@@ -1,4 +1,4 @@
-''' <summary>The jobs of MainForm, each run as a user runs it, with the recorder stand-in behind it.</summary>
+''' <summary>MainForm used as a user uses it, with the recorder stand-in behind it.</summary>
 Public Class MainFormTests
     Implements IDisposable
 
