@@ -1,10 +1,8 @@
 namespace ScrRecXLib
 {
     using System;
-    using System.Security;
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
-    using System.Runtime;
 
     /// <summary>
     /// The source interface name is given as a double-null-terminated list. That is the format
